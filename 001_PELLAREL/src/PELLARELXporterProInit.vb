@@ -118,7 +118,8 @@ Public Class PELLARELXporterProInit
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  Dim buttonhelp As New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonXPborderRevedit.SetContextualHelp(buttonhelp)
-                 Dim buttonXPborderCurrent As PushButton = currentpanel.AddItem(XPborderCurrent)
+                 Dim stackeditems As List(Of RibbonItem) = currentpanel.AddStackedItems(XPborderCurrent, XPborderReveditsheet, XPborderReveditchoose)
+                 Dim buttonXPborderCurrent As PushButton = stackeditems(0)
                  ' Specify all or some of the following as required
                  buttonXPborderCurrent.ToolTip = StartTooltip0
                  buttonXPborderCurrent.LargeImage = GetImageStream(LargeImage0)
@@ -126,7 +127,7 @@ Public Class PELLARELXporterProInit
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonXPborderCurrent.SetContextualHelp(buttonhelp)
-                 Dim buttonXPborderRevsheet As PushButton = currentpanel.AddItem(XPborderReveditsheet)
+                 Dim buttonXPborderRevsheet As PushButton = stackeditems(1)
                  ' Specify all or some of the following as required
                  buttonXPborderRevsheet.ToolTip = StartTooltipSheet
                  buttonXPborderRevsheet.LargeImage = GetImageStream(largeimageSheet)
@@ -134,14 +135,13 @@ Public Class PELLARELXporterProInit
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonXPborderRevsheet.SetContextualHelp(buttonhelp)
-                 Dim buttonXPchoose As PushButton = currentpanel.AddItem(XPborderReveditchoose)
+                 Dim buttonXPchoose As PushButton = stackeditems(2)
                  ' Specify all or some of the following as required
                  buttonXPchoose.ToolTip = StartTooltipChoose
                  buttonXPchoose.LargeImage = GetImageStream(largeimageChoose)
                  buttonXPchoose.Image = GetImageStream(largeimageChoose)
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonXPchoose.SetContextualHelp(buttonhelp)
-                 currentpanel.AddStackedItems(XPborderCurrent, XPborderReveditsheet, XPborderReveditchoose)
 
                  Dim buttoneditXPborderversion As PushButton = currentpanel.AddItem(XPborderRevisions)
                  ' Specify all or some of the following as required
@@ -346,7 +346,7 @@ Public Class PELLARELXporterProInit
              End If
          Next
          For Each ee In zip
-             ee.Extract(ZipExtractFolder, True)
+             ee.Extract(ZipExtractFolder, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
          Next
      Catch ex As Exception
          MsgBox(ex.ToString, vbCritical)
