@@ -56,8 +56,6 @@ namespace Autodesk.Revit.UI
 
         public void CreateRibbonTab(string tabName)
         {
-            if (tabs.ContainsKey(tabName))
-                throw new ArgumentException("A tab named " + tabName + " already exists.");
             if (tabs.Count > MaxCustomTabs)
                 throw new Exceptions.InvalidOperationException("No more custom tabs can be created.");
             tabs.Add(tabName, new List<RibbonPanel>());
