@@ -61,21 +61,21 @@ namespace Autodesk.Revit.UI
             tabs.Add(tabName, new List<RibbonPanel>());
         }
 
-        public List<RibbonPanel> GetRibbonPanels(string tabName)
+        List<RibbonPanel> PanelsOf(string tabName)
         {
             if (!tabs.ContainsKey(tabName))
                 throw new ArgumentException("There is no tab named " + tabName + ".");
-            return new List<RibbonPanel>(tabs[tabName]);
+            return tabs[tabName];
         }
+
+        public List<RibbonPanel> GetRibbonPanels(string tabName) => new List<RibbonPanel>(PanelsOf(tabName));
 
         public List<RibbonPanel> GetRibbonPanels(Tab tab) => GetRibbonPanels(AddInsTabName);
 
         public RibbonPanel CreateRibbonPanel(string tabName, string panelName)
         {
-            if (!tabs.ContainsKey(tabName))
-                throw new ArgumentException("There is no tab named " + tabName + ".");
             var panel = new RibbonPanel(panelName);
-            tabs[tabName].Add(panel);
+            PanelsOf(tabName).Add(panel);
             return panel;
         }
 
