@@ -333,21 +333,22 @@ Public Class PELLARELXporterProInit
  End Function
  Private Shared Function unzipfile(ZipExtractFolder As String, ZipFileToExtract As String) As Boolean
      Try
-         Dim zip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(ZipFileToExtract)
-         Dim ee As Ionic.Zip.ZipEntry
-         Dim baseFolder As String = System.IO.Path.GetFullPath(ZipExtractFolder)
-         If Not baseFolder.EndsWith(System.IO.Path.DirectorySeparatorChar.ToString()) Then
-             baseFolder &= System.IO.Path.DirectorySeparatorChar
-         End If
-         For Each ee In zip
-             Dim targetPath As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(baseFolder, ee.FileName))
-             If Not targetPath.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase) Then
-                 Return False
+         Using zip As Ionic.Zip.ZipFile = Ionic.Zip.ZipFile.Read(ZipFileToExtract)
+             Dim ee As Ionic.Zip.ZipEntry
+             Dim baseFolder As String = System.IO.Path.GetFullPath(ZipExtractFolder)
+             If Not baseFolder.EndsWith(System.IO.Path.DirectorySeparatorChar.ToString()) Then
+                 baseFolder &= System.IO.Path.DirectorySeparatorChar
              End If
-         Next
-         For Each ee In zip
-             ee.Extract(ZipExtractFolder, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
-         Next
+             For Each ee In zip
+                 Dim targetPath As String = System.IO.Path.GetFullPath(System.IO.Path.Combine(baseFolder, ee.FileName))
+                 If Not targetPath.StartsWith(baseFolder, StringComparison.OrdinalIgnoreCase) Then
+                     Return False
+                 End If
+             Next
+             For Each ee In zip
+                 ee.Extract(ZipExtractFolder, Ionic.Zip.ExtractExistingFileAction.OverwriteSilently)
+             Next
+         End Using
      Catch ex As Exception
          MsgBox(ex.ToString, vbCritical)
          Return False
@@ -360,30 +361,27 @@ Public Class PELLARELXporterProInit
      Dim regKey As Microsoft.Win32.RegistryKey
      Dim secKey As Microsoft.Win32.RegistryKey
      If HKCU = True Then
-         If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True) Is Nothing Then
+         regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
+         If regKey Is Nothing Then
              secKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE", True)
              regKey = secKey.CreateSubKey(regpath & "\" & subpath)
              secKey.Close()
-         Else
-             regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
          End If
      Else
          Dim principal As New System.Security.Principal.WindowsPrincipal(System.Security.Principal.WindowsIdentity.GetCurrent)
          If Not principal.IsInRole(System.Security.Principal.WindowsBuiltInRole.Administrator) Then
-             If Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & regpath & "\" & subpath, True) Is Nothing Then
+             regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & regpath & "\" & subpath, True)
+             If regKey Is Nothing Then
                  secKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\", True)
                  regKey = secKey.CreateSubKey(regpath & "\" & subpath)
                  secKey.Close()
-             Else
-                 regKey = Microsoft.Win32.Registry.CurrentUser.OpenSubKey("SOFTWARE\Classes\VirtualStore\MACHINE\SOFTWARE\" & regpath & "\" & subpath, True)
              End If
          Else
-             If Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True) Is Nothing Then
+             regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
+             If regKey Is Nothing Then
                  secKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE", True)
                  regKey = secKey.CreateSubKey(regpath & "\" & subpath)
                  secKey.Close()
-             Else
-                 regKey = Microsoft.Win32.Registry.LocalMachine.OpenSubKey("SOFTWARE\" & regpath & "\" & subpath, True)
              End If
          End If
      End If
