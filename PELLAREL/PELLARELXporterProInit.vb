@@ -21,9 +21,9 @@ Public Class PELLARELXporterProInit
  Public Function OnStartup(app As UIControlledApplication) As Result Implements IExternalApplication.OnStartup
      Try
 
-         Dim Expclass As String = "PELLAREL_XporterPro.dll"
-         Dim loadclass As String = "PelbeTo.dll"
-         Dim Remoteclass As String = "PELLARELXporterRemoteAddin.dll"
+         Dim Expdll As String = "PELLAREL_XporterPro.dll"
+         Dim loaddll As String = "PelbeTo.dll"
+         Dim Remotedll As String = "PELLARELXporterRemoteAddin.dll"
          Dim startname As String = "PELLARELXporterPro.clStart"
          Dim startbuttonname As String = "PELLAREL Xporter Pro"
          Dim startbuttontext As String = "PELLAREL Xporter Pro"
@@ -31,9 +31,9 @@ Public Class PELLARELXporterProInit
          Dim startlargeimage As String = "PELLAREL_Xporter_PRO_Ribbon_32x32_96.png"
          Dim smallimage As String = "PELLAREL_Xporter_PRO_Ribbon_16x16_96.png"
          Dim startThisViewName As String = "PELLARELXporterPro.clStartCurrent"
-         Dim LargeImage0 As String = "PELLAREL_Xporter_PRO_Star_16x16_96.png"
-         Dim smallimage0 As String = "PELLAREL_Xporter_PRO_Star_16x16_96.png"
-         Dim StartTooltip0 As String = "Start PELLAREL Xporter Pro and import the current sheet or view only using the last imported parameter settings."
+         Dim largeimageCurrent As String = "PELLAREL_Xporter_PRO_Star_16x16_96.png"
+         Dim smallimageCurrent As String = "PELLAREL_Xporter_PRO_Star_16x16_96.png"
+         Dim StartTooltipCurrent As String = "Start PELLAREL Xporter Pro and import the current sheet or view only using the last imported parameter settings."
          Dim startnameSheet As String = "PELLARELXporterPro.clStartSheets"
          Dim largeimageSheet As String = "PELLAREL_Xporter_PRO_Sheet_16x16_96.png"
          Dim smallimageSheet As String = "PELLAREL_Xporter_PRO_Sheet_16x16_96.png"
@@ -58,10 +58,10 @@ Public Class PELLARELXporterProInit
          Dim largeimagefileupgrade As String = "PELLAREL_Xporter_PRO_Upgrader_32x32_96.png"
          Dim smallimagefileupgrade As String = "PELLAREL_Xporter_PRO_Upgrader_16x16_96.png"
          Dim StartTooltipfileupgrade As String = "Start PELLAREL Xporter Pro File Upgrader."
-         Dim startbuttonAconexHandler As String = "PELLARELXporterPro.clStartAconexUploader"
-         Dim largeimageAconexHandler As String = "PELLAREL_Xporter_PRO_Aconex_Uploader_Logo_32x32_96.png"
-         Dim smallimageAconexHandler As String = "PELLAREL_Xporter_PRO_Aconex_Uploader_Logo_16x16_96.png"
-         Dim StartTooltipAconexHandler As String = "Start PELLAREL Aconex Uploader."
+         Dim startbuttonAconexUploader As String = "PELLARELXporterPro.clStartAconexUploader"
+         Dim largeimageAconexUploader As String = "PELLAREL_Xporter_PRO_Aconex_Uploader_Logo_32x32_96.png"
+         Dim smallimageAconexUploader As String = "PELLAREL_Xporter_PRO_Aconex_Uploader_Logo_16x16_96.png"
+         Dim StartTooltipAconexUploader As String = "Start PELLAREL Aconex Uploader."
          Dim startbuttonWakeUpRTVXPorter As String = "PELLARELXporterPro.clStartWakeUp"
          Dim largeimageWakeUpRTVXPorter As String = "PELLAREL_Xporter_PRO_Wake_Up_32x32_96.png"
          Dim smallimageWakeUpRTVXPorter As String = "PELLAREL_Xporter_PRO_Wake_Up_16x16_96.png"
@@ -70,238 +70,238 @@ Public Class PELLARELXporterProInit
          Dim RTVname As String = "PELLAREL Xporter Pro"
 
          Dim DLLFilePath As String = Me.[GetType]().Assembly.Location
-         Dim dllFileName As String = DLLFilePath.Replace(loadclass, Expclass)
+         Dim dllFileName As String = DLLFilePath.Replace(loaddll, Expdll)
          Dim panelexists As Boolean = False
          Dim PELLARELTabname As String = "PELLAREL Tools"
          Dim Panels As List(Of RibbonPanel) = Nothing
-         Dim istabstab As Boolean = True
-         Dim istabstabnot As Boolean = False
+         Dim tabexists As Boolean = True
+         Dim useaddinstab As Boolean = False
          Try
              Panels = app.GetRibbonPanels(PELLARELTabname)
          Catch ex As Exception
-             istabstab = False
+             tabexists = False
              Try
                  app.CreateRibbonTab(PELLARELTabname)
                  Panels = app.GetRibbonPanels(PELLARELTabname)
              Catch exinv As Autodesk.Revit.Exceptions.InvalidOperationException
                  Panels = app.GetRibbonPanels(Tab.[AddIns])
-                 istabstabnot = True
+                 useaddinstab = True
              End Try
          End Try
 
-         Dim XPborderReveditbutton As PushButtonData = New PushButtonData("Xporter Pro", "Xporter Pro", dllFileName, startname)
+         Dim XporterProbutton As PushButtonData = New PushButtonData("Xporter Pro", "Xporter Pro", dllFileName, startname)
 
-         Dim XPborderCurrent As PushButtonData = New PushButtonData("Current", "Current", dllFileName, startThisViewName)
-         Dim XPborderReveditsheet As PushButtonData = New PushButtonData("Sheets", "Sheets", dllFileName, startnameSheet)
-         Dim XPborderReveditchoose As PushButtonData = New PushButtonData("Views", "Views", dllFileName, startbuttonChoose)
+         Dim Currentbutton As PushButtonData = New PushButtonData("Current", "Current", dllFileName, startThisViewName)
+         Dim Sheetsbutton As PushButtonData = New PushButtonData("Sheets", "Sheets", dllFileName, startnameSheet)
+         Dim Viewsbutton As PushButtonData = New PushButtonData("Views", "Views", dllFileName, startbuttonChoose)
 
 
-         Dim RemoteXPborderReveditexterior As PushButtonData = New PushButtonData("Remote", "Remote", DLLFilePath.Replace(loadclass, Remoteclass), startbuttonRemote)
-         Dim XPborderRevisions As PushButtonData = New PushButtonData("Revisions", "Revisions", dllFileName, startbuttonversion)
+         Dim Remotebutton As PushButtonData = New PushButtonData("Remote", "Remote", DLLFilePath.Replace(loaddll, Remotedll), startbuttonRemote)
+         Dim Revisionsbutton As PushButtonData = New PushButtonData("Revisions", "Revisions", dllFileName, startbuttonversion)
 
-         Dim XPborderImportCSVbutton As PushButtonData = New PushButtonData("Import Sheets", "Import Sheets", dllFileName, startbuttonImportCSV)
-         XPborderImportCSVbutton.LongDescription = "Import Sheets from CSV File"
-         XPborderImportCSVbutton.ToolTip = "Create new sheets from sheet imformation in a CSV file"
-         Dim XPborderFileUpgraderbutton As PushButtonData = New PushButtonData("File Upgrader", "File Upgrader", dllFileName, startbuttonfileupgrade)
-         Dim AconexHandler As PushButtonData = New PushButtonData("Aconex Uploader", "Aconex Uploader", dllFileName, startbuttonAconexHandler)
+         Dim ImportCSVbutton As PushButtonData = New PushButtonData("Import Sheets", "Import Sheets", dllFileName, startbuttonImportCSV)
+         ImportCSVbutton.LongDescription = "Import Sheets from CSV File"
+         ImportCSVbutton.ToolTip = "Create new sheets from sheet imformation in a CSV file"
+         Dim FileUpgraderbutton As PushButtonData = New PushButtonData("File Upgrader", "File Upgrader", dllFileName, startbuttonfileupgrade)
+         Dim AconexUploader As PushButtonData = New PushButtonData("Aconex Uploader", "Aconex Uploader", dllFileName, startbuttonAconexUploader)
          Dim WakeupProject As PushButtonData = New PushButtonData("WakeUp Project", "WakeUp Project", dllFileName, startbuttonWakeUpRTVXPorter)
 
          For Each rvtPanel As RibbonPanel In Panels
              If (rvtPanel.Name.ToUpper.Equals(RTVname.ToUpper)) Then
                  panelexists = True
                  Dim currentpanel As RibbonPanel = rvtPanel
-                 Dim buttonXPborderRevedit As PushButton = currentpanel.AddItem(XPborderReveditbutton)
+                 Dim buttonXporterPro As PushButton = currentpanel.AddItem(XporterProbutton)
                  ' Specify all or some of the following as required
-                 buttonXPborderRevedit.ToolTip = startbuttontooltip
-                 buttonXPborderRevedit.LargeImage = GetImageStream(startlargeimage)
-                 buttonXPborderRevedit.Image = GetImageStream(smallimage)
+                 buttonXporterPro.ToolTip = startbuttontooltip
+                 buttonXporterPro.LargeImage = GetImageStream(startlargeimage)
+                 buttonXporterPro.Image = GetImageStream(smallimage)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  Dim buttonhelp As New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonXPborderRevedit.SetContextualHelp(buttonhelp)
-                 Dim stackeditems As List(Of RibbonItem) = currentpanel.AddStackedItems(XPborderCurrent, XPborderReveditsheet, XPborderReveditchoose)
-                 Dim buttonXPborderCurrent As PushButton = stackeditems(0)
+                 buttonXporterPro.SetContextualHelp(buttonhelp)
+                 Dim stackeditems As List(Of RibbonItem) = currentpanel.AddStackedItems(Currentbutton, Sheetsbutton, Viewsbutton)
+                 Dim buttonCurrent As PushButton = stackeditems(0)
                  ' Specify all or some of the following as required
-                 buttonXPborderCurrent.ToolTip = StartTooltip0
-                 buttonXPborderCurrent.LargeImage = GetImageStream(LargeImage0)
-                 buttonXPborderCurrent.Image = GetImageStream(LargeImage0)
+                 buttonCurrent.ToolTip = StartTooltipCurrent
+                 buttonCurrent.LargeImage = GetImageStream(largeimageCurrent)
+                 buttonCurrent.Image = GetImageStream(largeimageCurrent)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonXPborderCurrent.SetContextualHelp(buttonhelp)
-                 Dim buttonXPborderRevsheet As PushButton = stackeditems(1)
+                 buttonCurrent.SetContextualHelp(buttonhelp)
+                 Dim buttonSheets As PushButton = stackeditems(1)
                  ' Specify all or some of the following as required
-                 buttonXPborderRevsheet.ToolTip = StartTooltipSheet
-                 buttonXPborderRevsheet.LargeImage = GetImageStream(largeimageSheet)
-                 buttonXPborderRevsheet.Image = GetImageStream(largeimageSheet)
+                 buttonSheets.ToolTip = StartTooltipSheet
+                 buttonSheets.LargeImage = GetImageStream(largeimageSheet)
+                 buttonSheets.Image = GetImageStream(largeimageSheet)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonXPborderRevsheet.SetContextualHelp(buttonhelp)
-                 Dim buttonXPchoose As PushButton = stackeditems(2)
+                 buttonSheets.SetContextualHelp(buttonhelp)
+                 Dim buttonViews As PushButton = stackeditems(2)
                  ' Specify all or some of the following as required
-                 buttonXPchoose.ToolTip = StartTooltipChoose
-                 buttonXPchoose.LargeImage = GetImageStream(largeimageChoose)
-                 buttonXPchoose.Image = GetImageStream(largeimageChoose)
+                 buttonViews.ToolTip = StartTooltipChoose
+                 buttonViews.LargeImage = GetImageStream(largeimageChoose)
+                 buttonViews.Image = GetImageStream(largeimageChoose)
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonXPchoose.SetContextualHelp(buttonhelp)
+                 buttonViews.SetContextualHelp(buttonhelp)
 
-                 Dim buttoneditXPborderversion As PushButton = currentpanel.AddItem(XPborderRevisions)
+                 Dim buttonRevisions As PushButton = currentpanel.AddItem(Revisionsbutton)
                  ' Specify all or some of the following as required
-                 buttoneditXPborderversion.ToolTip = StartTooltipversion
-                 buttoneditXPborderversion.LargeImage = GetImageStream(largeimageversion)
-                 buttoneditXPborderversion.Image = GetImageStream(smallimageversion)
+                 buttonRevisions.ToolTip = StartTooltipversion
+                 buttonRevisions.LargeImage = GetImageStream(largeimageversion)
+                 buttonRevisions.Image = GetImageStream(smallimageversion)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttoneditXPborderversion.SetContextualHelp(buttonhelp)
-                 Dim buttoneditXPborderImportCSV As PushButton = currentpanel.AddItem(XPborderImportCSVbutton)
+                 buttonRevisions.SetContextualHelp(buttonhelp)
+                 Dim buttonImportCSV As PushButton = currentpanel.AddItem(ImportCSVbutton)
                  ' Specify all or some of the following as required
-                 buttoneditXPborderImportCSV.ToolTip = StartTooltipImportCSV
-                 buttoneditXPborderImportCSV.LargeImage = GetImageStream(largeimageImportCSV)
-                 buttoneditXPborderImportCSV.Image = GetImageStream(smallimageImportCSV)
+                 buttonImportCSV.ToolTip = StartTooltipImportCSV
+                 buttonImportCSV.LargeImage = GetImageStream(largeimageImportCSV)
+                 buttonImportCSV.Image = GetImageStream(smallimageImportCSV)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttoneditXPborderImportCSV.SetContextualHelp(buttonhelp)
-                 Dim buttonRemoteXPexterior As PushButton = currentpanel.AddItem(RemoteXPborderReveditexterior)
+                 buttonImportCSV.SetContextualHelp(buttonhelp)
+                 Dim buttonRemote As PushButton = currentpanel.AddItem(Remotebutton)
                  ' Specify all or some of the following as required
-                 buttonRemoteXPexterior.ToolTip = StartTooltipRemote
-                 buttonRemoteXPexterior.LargeImage = GetImageStream(largeimageRemote)
-                 buttonRemoteXPexterior.Image = GetImageStream(smallimageRemote)
+                 buttonRemote.ToolTip = StartTooltipRemote
+                 buttonRemote.LargeImage = GetImageStream(largeimageRemote)
+                 buttonRemote.Image = GetImageStream(smallimageRemote)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonRemoteXPexterior.SetContextualHelp(buttonhelp)
+                 buttonRemote.SetContextualHelp(buttonhelp)
 
 
-                 Dim buttonXPborderFileUpgrader As PushButton = currentpanel.AddItem(XPborderFileUpgraderbutton)
+                 Dim buttonFileUpgrader As PushButton = currentpanel.AddItem(FileUpgraderbutton)
                  ' Specify all or some of the following as required
-                 buttonXPborderFileUpgrader.ToolTip = StartTooltipfileupgrade
-                 buttonXPborderFileUpgrader.LargeImage = GetImageStream(largeimagefileupgrade)
-                 buttonXPborderFileUpgrader.Image = GetImageStream(smallimagefileupgrade)
+                 buttonFileUpgrader.ToolTip = StartTooltipfileupgrade
+                 buttonFileUpgrader.LargeImage = GetImageStream(largeimagefileupgrade)
+                 buttonFileUpgrader.Image = GetImageStream(smallimagefileupgrade)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonXPborderFileUpgrader.SetContextualHelp(buttonhelp)
+                 buttonFileUpgrader.SetContextualHelp(buttonhelp)
 
 
-                 Dim buttonAconexHandler As PushButton = currentpanel.AddItem(WakeupProject)
+                 Dim buttonWakeupProject As PushButton = currentpanel.AddItem(WakeupProject)
                  ' Specify all or some of the following as required
-                 buttonAconexHandler.ToolTip = StartTooltipWakeUpRTVXPorter
-                 buttonAconexHandler.LargeImage = GetImageStream(largeimageWakeUpRTVXPorter)
-                 buttonAconexHandler.Image = GetImageStream(smallimageWakeUpRTVXPorter)
+                 buttonWakeupProject.ToolTip = StartTooltipWakeUpRTVXPorter
+                 buttonWakeupProject.LargeImage = GetImageStream(largeimageWakeUpRTVXPorter)
+                 buttonWakeupProject.Image = GetImageStream(smallimageWakeUpRTVXPorter)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonAconexHandler.SetContextualHelp(buttonhelp)
+                 buttonWakeupProject.SetContextualHelp(buttonhelp)
 
 
 
-                 Dim buttonAconex As PushButton = currentpanel.AddItem(AconexHandler)
+                 Dim buttonAconexUploader As PushButton = currentpanel.AddItem(AconexUploader)
                  ' Specify all or some of the following as required
-                 buttonAconex.ToolTip = StartTooltipAconexHandler
-                 buttonAconex.LargeImage = GetImageStream(largeimageAconexHandler)
-                 buttonAconex.Image = GetImageStream(smallimageAconexHandler)
+                 buttonAconexUploader.ToolTip = StartTooltipAconexUploader
+                 buttonAconexUploader.LargeImage = GetImageStream(largeimageAconexUploader)
+                 buttonAconexUploader.Image = GetImageStream(smallimageAconexUploader)
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-                 buttonAconex.SetContextualHelp(buttonhelp)
+                 buttonAconexUploader.SetContextualHelp(buttonhelp)
                  Exit For
              End If
          Next
          If (panelexists = False) Then
              Dim currentpanelnew As RibbonPanel
-             If (istabstabnot = True) Then
+             If (useaddinstab = True) Then
                  currentpanelnew = app.CreateRibbonPanel(Tab.AddIns, RTVname)
              Else
                  currentpanelnew = app.CreateRibbonPanel(PELLARELTabname, RTVname)
              End If
 
-             Dim buttonXPborderRevedit As PushButton = currentpanelnew.AddItem(XPborderReveditbutton)
+             Dim buttonXporterPro As PushButton = currentpanelnew.AddItem(XporterProbutton)
              ' Specify all or some of the following as required
-             buttonXPborderRevedit.ToolTip = startbuttontooltip
-             buttonXPborderRevedit.LargeImage = GetImageStream(startlargeimage)
-             buttonXPborderRevedit.Image = GetImageStream(smallimage)
+             buttonXporterPro.ToolTip = startbuttontooltip
+             buttonXporterPro.LargeImage = GetImageStream(startlargeimage)
+             buttonXporterPro.Image = GetImageStream(smallimage)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              Dim buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonXPborderRevedit.SetContextualHelp(buttonhelp)
-             Dim newitems As List(Of RibbonItem) = currentpanelnew.AddStackedItems(XPborderCurrent, XPborderReveditsheet, XPborderReveditchoose)
+             buttonXporterPro.SetContextualHelp(buttonhelp)
+             Dim newitems As List(Of RibbonItem) = currentpanelnew.AddStackedItems(Currentbutton, Sheetsbutton, Viewsbutton)
 
-             Dim buttonXPborderCurrent As PushButton = newitems(0)
+             Dim buttonCurrent As PushButton = newitems(0)
 
 
              ' Specify all or some of the following as required
-             buttonXPborderCurrent.ToolTip = StartTooltip0
-             buttonXPborderCurrent.LargeImage = GetImageStream(LargeImage0)
-             buttonXPborderCurrent.Image = GetImageStream(LargeImage0)
+             buttonCurrent.ToolTip = StartTooltipCurrent
+             buttonCurrent.LargeImage = GetImageStream(largeimageCurrent)
+             buttonCurrent.Image = GetImageStream(largeimageCurrent)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonXPborderCurrent.SetContextualHelp(buttonhelp)
-             Dim buttonXPborderRevsheet As PushButton = newitems(1)
+             buttonCurrent.SetContextualHelp(buttonhelp)
+             Dim buttonSheets As PushButton = newitems(1)
 
 
              ' Specify all or some of the following as required
-             buttonXPborderRevsheet.ToolTip = StartTooltipSheet
-             buttonXPborderRevsheet.LargeImage = GetImageStream(largeimageSheet)
-             buttonXPborderRevsheet.Image = GetImageStream(largeimageSheet)
+             buttonSheets.ToolTip = StartTooltipSheet
+             buttonSheets.LargeImage = GetImageStream(largeimageSheet)
+             buttonSheets.Image = GetImageStream(largeimageSheet)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonXPborderRevsheet.SetContextualHelp(buttonhelp)
+             buttonSheets.SetContextualHelp(buttonhelp)
 
-             Dim buttonXPchoose As PushButton = newitems(2)
+             Dim buttonViews As PushButton = newitems(2)
 
 
              ' Specify all or some of the following as required
-             buttonXPchoose.ToolTip = StartTooltipChoose
-             buttonXPchoose.LargeImage = GetImageStream(largeimageChoose)
-             buttonXPchoose.Image = GetImageStream(largeimageChoose)
+             buttonViews.ToolTip = StartTooltipChoose
+             buttonViews.LargeImage = GetImageStream(largeimageChoose)
+             buttonViews.Image = GetImageStream(largeimageChoose)
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonXPchoose.SetContextualHelp(buttonhelp)
+             buttonViews.SetContextualHelp(buttonhelp)
 
-             Dim buttoneditXPborderversion As PushButton = currentpanelnew.AddItem(XPborderRevisions)
+             Dim buttonRevisions As PushButton = currentpanelnew.AddItem(Revisionsbutton)
              ' Specify all or some of the following as required
-             buttoneditXPborderversion.ToolTip = StartTooltipversion
-             buttoneditXPborderversion.LargeImage = GetImageStream(largeimageversion)
-             buttoneditXPborderversion.Image = GetImageStream(smallimageversion)
+             buttonRevisions.ToolTip = StartTooltipversion
+             buttonRevisions.LargeImage = GetImageStream(largeimageversion)
+             buttonRevisions.Image = GetImageStream(smallimageversion)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttoneditXPborderversion.SetContextualHelp(buttonhelp)
-             Dim buttoneditXPborderImportCSV As PushButton = currentpanelnew.AddItem(XPborderImportCSVbutton)
+             buttonRevisions.SetContextualHelp(buttonhelp)
+             Dim buttonImportCSV As PushButton = currentpanelnew.AddItem(ImportCSVbutton)
              ' Specify all or some of the following as required
-             buttoneditXPborderImportCSV.ToolTip = StartTooltipImportCSV
-             buttoneditXPborderImportCSV.LargeImage = GetImageStream(largeimageImportCSV)
-             buttoneditXPborderImportCSV.Image = GetImageStream(smallimageImportCSV)
+             buttonImportCSV.ToolTip = StartTooltipImportCSV
+             buttonImportCSV.LargeImage = GetImageStream(largeimageImportCSV)
+             buttonImportCSV.Image = GetImageStream(smallimageImportCSV)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttoneditXPborderImportCSV.SetContextualHelp(buttonhelp)
-             Dim buttonRemoteXPexterior As PushButton = currentpanelnew.AddItem(RemoteXPborderReveditexterior)
+             buttonImportCSV.SetContextualHelp(buttonhelp)
+             Dim buttonRemote As PushButton = currentpanelnew.AddItem(Remotebutton)
              ' Specify all or some of the following as required
-             buttonRemoteXPexterior.ToolTip = StartTooltipRemote
-             buttonRemoteXPexterior.LargeImage = GetImageStream(largeimageRemote)
-             buttonRemoteXPexterior.Image = GetImageStream(smallimageRemote)
+             buttonRemote.ToolTip = StartTooltipRemote
+             buttonRemote.LargeImage = GetImageStream(largeimageRemote)
+             buttonRemote.Image = GetImageStream(smallimageRemote)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonRemoteXPexterior.SetContextualHelp(buttonhelp)
+             buttonRemote.SetContextualHelp(buttonhelp)
 
-             Dim buttonXPborderFileUpgrader As PushButton = currentpanelnew.AddItem(XPborderFileUpgraderbutton)
+             Dim buttonFileUpgrader As PushButton = currentpanelnew.AddItem(FileUpgraderbutton)
              ' Specify all or some of the following as required
-             buttonXPborderFileUpgrader.ToolTip = StartTooltipfileupgrade
-             buttonXPborderFileUpgrader.LargeImage = GetImageStream(largeimagefileupgrade)
-             buttonXPborderFileUpgrader.Image = GetImageStream(smallimagefileupgrade)
+             buttonFileUpgrader.ToolTip = StartTooltipfileupgrade
+             buttonFileUpgrader.LargeImage = GetImageStream(largeimagefileupgrade)
+             buttonFileUpgrader.Image = GetImageStream(smallimagefileupgrade)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonXPborderFileUpgrader.SetContextualHelp(buttonhelp)
+             buttonFileUpgrader.SetContextualHelp(buttonhelp)
 
-             Dim buttonAconexHandler As PushButton = currentpanelnew.AddItem(WakeupProject)
+             Dim buttonWakeupProject As PushButton = currentpanelnew.AddItem(WakeupProject)
              ' Specify all or some of the following as required
-             buttonAconexHandler.ToolTip = StartTooltipWakeUpRTVXPorter
-             buttonAconexHandler.LargeImage = GetImageStream(largeimageWakeUpRTVXPorter)
-             buttonAconexHandler.Image = GetImageStream(smallimageWakeUpRTVXPorter)
+             buttonWakeupProject.ToolTip = StartTooltipWakeUpRTVXPorter
+             buttonWakeupProject.LargeImage = GetImageStream(largeimageWakeUpRTVXPorter)
+             buttonWakeupProject.Image = GetImageStream(smallimageWakeUpRTVXPorter)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonAconexHandler.SetContextualHelp(buttonhelp)
+             buttonWakeupProject.SetContextualHelp(buttonhelp)
 
 
-             Dim buttonAconex As PushButton = currentpanelnew.AddItem(AconexHandler)
+             Dim buttonAconexUploader As PushButton = currentpanelnew.AddItem(AconexUploader)
              ' Specify all or some of the following as required
-             buttonAconex.ToolTip = StartTooltipAconexHandler
-             buttonAconex.LargeImage = GetImageStream(largeimageAconexHandler)
-             buttonAconex.Image = GetImageStream(smallimageAconexHandler)
+             buttonAconexUploader.ToolTip = StartTooltipAconexUploader
+             buttonAconexUploader.LargeImage = GetImageStream(largeimageAconexUploader)
+             buttonAconexUploader.Image = GetImageStream(smallimageAconexUploader)
              ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
              buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
-             buttonAconex.SetContextualHelp(buttonhelp)
+             buttonAconexUploader.SetContextualHelp(buttonhelp)
 
          End If
 
