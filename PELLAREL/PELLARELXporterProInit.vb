@@ -109,8 +109,7 @@ Public Class PELLARELXporterProInit
          For Each rvtPanel As RibbonPanel In Panels
              If (rvtPanel.Name.ToUpper.Equals(RTVname.ToUpper)) Then
                  panelexists = True
-                 Dim currentpanel As RibbonPanel = rvtPanel
-                 Dim buttonXporterPro As PushButton = currentpanel.AddItem(XporterProbutton)
+                 Dim buttonXporterPro As PushButton = rvtPanel.AddItem(XporterProbutton)
                  ' Specify all or some of the following as required
                  buttonXporterPro.ToolTip = startbuttontooltip
                  buttonXporterPro.LargeImage = GetImageStream(startlargeimage)
@@ -118,7 +117,7 @@ Public Class PELLARELXporterProInit
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  Dim buttonhelp As New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonXporterPro.SetContextualHelp(buttonhelp)
-                 Dim stackeditems As List(Of RibbonItem) = currentpanel.AddStackedItems(Currentbutton, Sheetsbutton, Viewsbutton)
+                 Dim stackeditems As List(Of RibbonItem) = rvtPanel.AddStackedItems(Currentbutton, Sheetsbutton, Viewsbutton)
                  Dim buttonCurrent As PushButton = stackeditems(0)
                  ' Specify all or some of the following as required
                  buttonCurrent.ToolTip = StartTooltipCurrent
@@ -143,7 +142,7 @@ Public Class PELLARELXporterProInit
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonViews.SetContextualHelp(buttonhelp)
 
-                 Dim buttonRevisions As PushButton = currentpanel.AddItem(Revisionsbutton)
+                 Dim buttonRevisions As PushButton = rvtPanel.AddItem(Revisionsbutton)
                  ' Specify all or some of the following as required
                  buttonRevisions.ToolTip = StartTooltipversion
                  buttonRevisions.LargeImage = GetImageStream(largeimageversion)
@@ -151,7 +150,7 @@ Public Class PELLARELXporterProInit
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonRevisions.SetContextualHelp(buttonhelp)
-                 Dim buttonImportCSV As PushButton = currentpanel.AddItem(ImportCSVbutton)
+                 Dim buttonImportCSV As PushButton = rvtPanel.AddItem(ImportCSVbutton)
                  ' Specify all or some of the following as required
                  buttonImportCSV.ToolTip = StartTooltipImportCSV
                  buttonImportCSV.LargeImage = GetImageStream(largeimageImportCSV)
@@ -159,7 +158,7 @@ Public Class PELLARELXporterProInit
                  ' Use the ContextualHelp class, see "Pro Revit for developers API 2012 pg. 1224"
                  buttonhelp = New Autodesk.Revit.UI.ContextualHelp(Autodesk.Revit.UI.ContextualHelpType.Url, "http://help.example/support/xporter-pro-interface-overview/")
                  buttonImportCSV.SetContextualHelp(buttonhelp)
-                 Dim buttonRemote As PushButton = currentpanel.AddItem(Remotebutton)
+                 Dim buttonRemote As PushButton = rvtPanel.AddItem(Remotebutton)
                  ' Specify all or some of the following as required
                  buttonRemote.ToolTip = StartTooltipRemote
                  buttonRemote.LargeImage = GetImageStream(largeimageRemote)
@@ -169,7 +168,7 @@ Public Class PELLARELXporterProInit
                  buttonRemote.SetContextualHelp(buttonhelp)
 
 
-                 Dim buttonFileUpgrader As PushButton = currentpanel.AddItem(FileUpgraderbutton)
+                 Dim buttonFileUpgrader As PushButton = rvtPanel.AddItem(FileUpgraderbutton)
                  ' Specify all or some of the following as required
                  buttonFileUpgrader.ToolTip = StartTooltipfileupgrade
                  buttonFileUpgrader.LargeImage = GetImageStream(largeimagefileupgrade)
@@ -179,7 +178,7 @@ Public Class PELLARELXporterProInit
                  buttonFileUpgrader.SetContextualHelp(buttonhelp)
 
 
-                 Dim buttonWakeupProject As PushButton = currentpanel.AddItem(WakeupProject)
+                 Dim buttonWakeupProject As PushButton = rvtPanel.AddItem(WakeupProject)
                  ' Specify all or some of the following as required
                  buttonWakeupProject.ToolTip = StartTooltipWakeUpRTVXPorter
                  buttonWakeupProject.LargeImage = GetImageStream(largeimageWakeUpRTVXPorter)
@@ -190,7 +189,7 @@ Public Class PELLARELXporterProInit
 
 
 
-                 Dim buttonAconexUploader As PushButton = currentpanel.AddItem(AconexUploader)
+                 Dim buttonAconexUploader As PushButton = rvtPanel.AddItem(AconexUploader)
                  ' Specify all or some of the following as required
                  buttonAconexUploader.ToolTip = StartTooltipAconexUploader
                  buttonAconexUploader.LargeImage = GetImageStream(largeimageAconexUploader)
