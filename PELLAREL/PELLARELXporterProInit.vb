@@ -69,7 +69,7 @@ Public Class PELLARELXporterProInit
 
          Dim RTVname As String = "PELLAREL Xporter Pro"
 
-         Dim DLLFilePath As String = Me.[GetType]().Assembly.Location
+         Dim DLLFilePath As String = Me.GetType().Assembly.Location
          Dim dllFileName As String = DLLFilePath.Replace(loaddll, Expdll)
          Dim panelexists As Boolean = False
          Dim PELLARELTabname As String = "PELLAREL Tools"
@@ -84,7 +84,7 @@ Public Class PELLARELXporterProInit
                  app.CreateRibbonTab(PELLARELTabname)
                  Panels = app.GetRibbonPanels(PELLARELTabname)
              Catch exinv As Autodesk.Revit.Exceptions.InvalidOperationException
-                 Panels = app.GetRibbonPanels(Tab.[AddIns])
+                 Panels = app.GetRibbonPanels(Tab.AddIns)
                  useaddinstab = True
              End Try
          End Try
@@ -326,7 +326,7 @@ Public Class PELLARELXporterProInit
  Private Function GetImageStream(ImageFullPath As String) As ImageSource
      Dim strm As System.IO.Stream = My.Application.GetType.Assembly.GetManifestResourceStream(ImageFullPath)
      If strm IsNot Nothing Then
-         Dim decoder As New PngBitmapDecoder(strm, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.[Default])
+         Dim decoder As New PngBitmapDecoder(strm, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.Default)
          Return decoder.Frames(0)
      End If
  End Function
