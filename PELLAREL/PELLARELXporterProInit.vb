@@ -323,8 +323,8 @@ Public Class PELLARELXporterProInit
      Return Result.Succeeded
  End Function
 
- Private Function GetImageStream(ImageFullPath As String) As ImageSource
-     Dim strm As System.IO.Stream = My.Application.GetType.Assembly.GetManifestResourceStream(ImageFullPath)
+ Private Function GetImageStream(ImageFileName As String) As ImageSource
+     Dim strm As System.IO.Stream = My.Application.GetType.Assembly.GetManifestResourceStream(ImageFileName)
      If strm IsNot Nothing Then
          Dim decoder As New PngBitmapDecoder(strm, BitmapCreateOptions.PreservePixelFormat, BitmapCacheOption.Default)
          Return decoder.Frames(0)
